@@ -328,6 +328,7 @@ KboForm1:
         Label2.Text = "RichTextBox"
         Button1.Text = "Installera RichTextBox, behövs från version 2012-3-1"
         btnDownload.Visible = True                  ' Starta-knapp synlig
+        ZipBox.Visible = True                       ' Val av packad fil synligt
         Button1.Visible = True                      ' Starta-knapp synlig
     End Sub
 
@@ -363,6 +364,7 @@ KboForm1:
             Exit Function
         End If
         Try
+            System.IO.Compression.ZipFile.ExtractToDirectory(source, destination)
         Catch
             Unzip = False
             Exit Function
