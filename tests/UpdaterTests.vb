@@ -13,23 +13,12 @@ Public Class UpdaterTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub StartaKeepsABackupAndStartsTheDownloadedProgram()
+    ' Plain, or packed as a zip ("Hämta packad fil" ticked) and unpacked.
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub StartaKeepsABackupAndStartsTheDownloadedProgram(ByVal packed As Boolean)
         Using run As New Run()
             run.Open()
-            run.Press("^Starta$")
-            run.WaitWindow("^bv2_2012\.exe 2013\.2\.14$")
-            Assert.True(run.Updater.WaitForExit(10000))
-            Assert.True(run.SameAs("bv2_2012.exe", "new"))
-            Assert.True(run.SameAs("bv2_2012_backup.exe", "old"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub PackedDownloadIsUnpackedAndStarted()
-        Using run As New Run()
-            run.Open()
-            run.Press("packad fil$")
+            If packed Then run.Press("packad fil$")
             run.Press("^Starta$")
             run.WaitWindow("^bv2_2012\.exe 2013\.2\.14$")
             Assert.True(run.Updater.WaitForExit(10000))
