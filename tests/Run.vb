@@ -8,7 +8,6 @@ Public Class Run
     Public ReadOnly App As String = Path.Combine(Folder, "app")
     Public ReadOnly Site As String = Path.Combine(Folder, "site", "Program")
     Public Updater As Process
-    Private server As Process
 
     Public Sub New()
         Start("bash", Path.Combine(Top, "stubs", "start") & " layout " & Folder).WaitForExit()
@@ -16,7 +15,7 @@ Public Class Run
 
     ' Starts the site and the updater, and waits until the updater has read the site's version.
     Public Sub Open()
-        server = Start("mono", Path.Combine(Top, "run", "build", "site", "SiteServer.exe") & " " & Path.Combine(Folder, "site"))
+        Dim server As Process = Start("mono", Path.Combine(Top, "run", "build", "site", "SiteServer.exe") & " " & Path.Combine(Folder, "site"))
         Dim updaterStart As ProcessStartInfo = Info("mono", Path.Combine(App, "SimpleDownloadFile.exe"))
         updaterStart.EnvironmentVariables("MONO_IOMAP") = "all"
         updaterStart.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & server.StandardOutput.ReadLine()

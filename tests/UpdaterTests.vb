@@ -49,9 +49,10 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub AvbrytDuringADownloadRestoresAndStartsTheInstalledProgram()
-        Using run As New Run(), large As FileStream = File.OpenWrite(Path.Combine(run.Site, "bv2_2012.exe"))
-            large.SetLength(400000000)
-            large.Close()
+        Using run As New Run()
+            Using large As FileStream = File.OpenWrite(Path.Combine(run.Site, "bv2_2012.exe"))
+                large.SetLength(400000000)
+            End Using
             run.Open()
             run.Press("^Starta$")
             run.WaitWindow("^Nedladdat [1-9]")
