@@ -189,32 +189,37 @@ KboForm1:
         Dim speed As Double = -1
         Dim counter As Integer = 0
         Dim totalRead As Int32
-        While True
-            If Me.BackgroundWorker1.CancellationPending Then
-                Exit While
-            End If
+        Try
+            While True
+                If Me.BackgroundWorker1.CancellationPending Then
+                    Exit While
+                End If
 
-            sw.Start()
-            Dim buffer(4095) As Byte
-            Dim bytesRead As Integer = response.GetResponseStream.Read(buffer, 0, 4096)
-            totalRead += bytesRead
-            Dim readSoFar As Long = totalRead
-            Dim percentage As Int16 = CShort(readSoFar / fileLength * 100)
-            Me.Invoke(d2, New Object() {fileLength, totalRead, percentage, speed})
+                sw.Start()
+                Dim buffer(4095) As Byte
+                Dim bytesRead As Integer = response.GetResponseStream.Read(buffer, 0, 4096)
+                totalRead += bytesRead
+                Dim readSoFar As Long = totalRead
+                Dim percentage As Int16 = If(fileLength > 0, CShort(readSoFar / fileLength * 100), 0)
+                Me.Invoke(d2, New Object() {fileLength, totalRead, percentage, speed})
 
-            If bytesRead = 0 Then
-                Exit While
-            End If
+                If bytesRead = 0 Then
+                    Exit While
+                End If
 
-            fs.Write(buffer, 0, bytesRead)
-            sw.Stop()
-            counter += 1
-            If counter >= 5 Then
-                speed = 1024 * 20 / (sw.ElapsedMilliseconds / 1000)
-                sw.Reset()
-                counter = 0
-            End If
-        End While
+                fs.Write(buffer, 0, bytesRead)
+                sw.Stop()
+                counter += 1
+                If counter >= 5 Then
+                    speed = 1024 * 20 / (sw.ElapsedMilliseconds / 1000)
+                    sw.Reset()
+                    counter = 0
+                End If
+            End While
+        Catch ex As Exception
+            Me.BackgroundWorker1.CancelAsync()  ' bruten förbindelse eller skrivfel: som Avbryt, delvis hämtad fil tas bort
+        End Try
+        If totalRead < fileLength Then Me.BackgroundWorker1.CancelAsync() ' förbindelsen stängdes före filens slut
         response.GetResponseStream().Close()
         fs.Close()
 

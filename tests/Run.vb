@@ -8,6 +8,8 @@ Public Class Run
     Public ReadOnly App As String = Path.Combine(Folder, "app")
     Public ReadOnly Site As String = Path.Combine(Folder, "site", "Program")
     Public Updater As Process
+    Private server As Process
+    Private port As String
 
     Public Sub New()
         Start("bash", Path.Combine(Top, "stubs", "start") & " layout " & Folder).WaitForExit()
@@ -15,12 +17,22 @@ Public Class Run
 
     ' Starts the site and the updater, and waits until the updater has read the site's version.
     Public Sub Open()
-        Dim server As Process = Start("mono", Path.Combine(Top, "run", "build", "site", "SiteServer.exe") & " " & Path.Combine(Folder, "site"))
+        server = Start("mono", Path.Combine(Top, "run", "build", "site", "SiteServer.exe") & " " & Path.Combine(Folder, "site"))
+        port = server.StandardOutput.ReadLine()
         Dim updaterStart As ProcessStartInfo = Info("mono", Path.Combine(App, "SimpleDownloadFile.exe"))
         updaterStart.EnvironmentVariables("MONO_IOMAP") = "all"
-        updaterStart.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & server.StandardOutput.ReadLine()
+        updaterStart.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & port
         Updater = Process.Start(updaterStart)
         WaitWindow("^Version som finns att h.*mta .*r 2013")
+    End Sub
+
+    ' Drops the site's connections midway: reset, as a broken network does (ss -K), or closed, as the site ends.
+    Public Sub DropSite(ByVal reset As Boolean)
+        If reset Then
+            Start("ss", "-K sport = :" & port).WaitForExit()
+        Else
+            server.Kill()
+        End If
     End Sub
 
     ' Waits for a visible window whose name matches the pattern and gives its id.

@@ -47,8 +47,9 @@ Public Class UpdaterTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub AvbrytDuringADownloadRestoresAndStartsTheInstalledProgram()
+    ' Avbryt, or the site's connection reset or closed midway.
+    <Theory, InlineData("Avbryt"), InlineData("reset"), InlineData("closed")>
+    Public Sub StoppedDownloadRestoresAndStartsTheInstalledProgram(ByVal how As String)
         Using run As New Run()
             Using large As FileStream = File.OpenWrite(Path.Combine(run.Site, "bv2_2012.exe"))
                 large.SetLength(400000000)
@@ -56,7 +57,8 @@ Public Class UpdaterTests
             run.Open()
             run.Press("^Starta$")
             run.WaitWindow("^Nedladdat [1-9]")
-            run.Press("^Avbryt$")
+            If how = "Avbryt" Then run.Press("^Avbryt$") Else run.DropSite(how = "reset")
+            run.WaitWindow("^Avruten updatering")
             run.WaitWindow("^bv2_2012\.exe 2012\.3\.1$")
             Assert.True(run.Updater.WaitForExit(10000))
             Assert.True(run.SameAs("bv2_2012.exe", "old"))
