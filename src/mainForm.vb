@@ -271,9 +271,10 @@ KboForm1:
         '
         ' Hämtar Versionsnummer och information lagrad i BV2_2012.exe
         '
-        Dim versionInfoBV2 As FileVersionInfo = _
+        Dim versionInfoBV2 As FileVersionInfo = Nothing
+        If Dir(System.Windows.Forms.Application.StartupPath & "\BV2_2012.EXE") <> "" Then versionInfoBV2 = _
             FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.StartupPath & _
-            "\BV2_2012.EXE")         ' Hämta den installerade filens versionsnummer
+            "\BV2_2012.EXE")         ' Hämta den installerade filens versionsnummer, om den finns
         '
         ' Hämtar info från websajt 
         '
@@ -296,7 +297,7 @@ KboForm1:
         BackgroundWorker1.RunWorkerAsync()
         Timer1.Interval = 5000              ' i millisekunder, 5 sekunder ger fint utrymme att läsa av texterna...
         Timer1.Enabled = True
-        Do While Not WaitFlag
+        Do While Not (WaitFlag And (DownloadReady Or DownloadCancel))      ' minst 5 sekunder, och tills infofilen är hämtad
             System.Windows.Forms.Application.DoEvents()
         Loop
 
@@ -328,7 +329,7 @@ KboForm1:
         "Filen hämtas till " & System.Windows.Forms.Application.StartupPath & "\"
 
         Label3.Text = "Version som finns att hämta är " & File_year & "." & File_Month & "." & File_day & " som är skapad " & File_createddate
-        Label5.Text = "Version som finns att hämta är " & versionInfoBV2.ProductVersion & " som är skapad " & versionInfoBV2.Comments
+        If versionInfoBV2 IsNot Nothing Then Label5.Text = "Version som finns att hämta är " & versionInfoBV2.ProductVersion & " som är skapad " & versionInfoBV2.Comments
 
         Label2.Text = "RichTextBox"
         Button1.Text = "Installera RichTextBox, behövs från version 2012-3-1"

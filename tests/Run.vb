@@ -15,14 +15,20 @@ Public Class Run
         Start("bash", Path.Combine(Top, "stubs", "start") & " layout " & Folder).WaitForExit()
     End Sub
 
-    ' Starts the site and the updater, and waits until the updater has read the site's version.
-    Public Sub Open()
+    ' Starts the site and the updater, and waits until the updater has read the site's version. A slow site answers
+    ' only after siteDelay milliseconds: it is stopped meanwhile.
+    Public Sub Open(Optional ByVal siteDelay As Integer = 0)
         server = Start("mono", Path.Combine(Top, "run", "build", "site", "SiteServer.exe") & " " & Path.Combine(Folder, "site"))
         port = server.StandardOutput.ReadLine()
         Dim updaterStart As ProcessStartInfo = Info("mono", Path.Combine(App, "SimpleDownloadFile.exe"))
         updaterStart.EnvironmentVariables("MONO_IOMAP") = "all"
         updaterStart.EnvironmentVariables("http_proxy") = "http://127.0.0.1:" & port
+        If siteDelay > 0 Then Start("kill", "-STOP " & server.Id).WaitForExit()
         Updater = Process.Start(updaterStart)
+        If siteDelay > 0 Then
+            Threading.Thread.Sleep(siteDelay)
+            Start("kill", "-CONT " & server.Id).WaitForExit()
+        End If
         WaitWindow("^Version som finns att h.*mta .*r 2013")
     End Sub
 

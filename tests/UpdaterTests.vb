@@ -1,10 +1,11 @@
 ' The updater's jobs, run as a user runs them: the built updater and the stand-ins of stubs/, laid out by stubs/start.
 Public Class UpdaterTests
 
-    <Fact>
-    Public Sub StartShowsTheSitesAndTheInstalledVersion()
+    ' Also from a site slower than the start's five seconds.
+    <Theory, InlineData(0), InlineData(7000)>
+    Public Sub StartShowsTheSitesAndTheInstalledVersion(ByVal siteDelay As Integer)
         Using run As New Run()
-            run.Open()
+            run.Open(siteDelay)
             run.WaitWindow("^Version som finns att h.*mta .*r 2013\.2\.14 som .*r skapad 14/2 2013$")
             run.WaitWindow("^Version som finns att h.*mta .*r 2012\.3\.1 som .*r skapad 1/3 2012$")
             run.WaitWindow("^Starta$")
@@ -24,6 +25,19 @@ Public Class UpdaterTests
             Assert.True(run.Updater.WaitForExit(10000))
             Assert.True(run.SameAs("bv2_2012.exe", "new"))
             Assert.True(run.SameAs("bv2_2012_backup.exe", "old"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StartaInstallsTheProgramWhereNoneIsInstalled()
+        Using run As New Run()
+            File.Delete(Path.Combine(run.App, "bv2_2012.exe"))
+            File.Delete(Path.Combine(run.App, "BV2_2012.EXE"))
+            run.Open()
+            run.Press("^Starta$")
+            run.WaitWindow("^bv2_2012\.exe 2013\.2\.14$")
+            Assert.True(run.SameAs("bv2_2012.exe", "new"))
+            Assert.False(File.Exists(Path.Combine(run.App, "bv2_2012_backup.exe")))
         End Using
     End Sub
 
