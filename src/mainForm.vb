@@ -421,6 +421,7 @@ KboForm1:
             Do While Not WaitFlag
                 System.Windows.Forms.Application.DoEvents()
             Loop
+            btnDownload.Enabled = True                  ' Starta-knapp tillgänglig igen
         End If
         '    nu finns i hämtad packad fil i hårddisk... 
 

@@ -41,6 +41,7 @@ Public Class UpdaterTests
         End Using
     End Sub
 
+    ' Then Starta still updates the program.
     <Fact>
     Public Sub RichTextBoxIsFetchedAndStarted()
         Using run As New Run()
@@ -48,6 +49,8 @@ Public Class UpdaterTests
             run.Press("^Installera RichTextBox")
             run.WaitWindow("^RichTextBox\.exe 2013\.2\.14$")
             Assert.True(run.SameAs("RichTextBox.exe", "new"))
+            run.Press("^Starta$")
+            run.WaitWindow("^bv2_2012\.exe 2013\.2\.14$")
         End Using
     End Sub
 
