@@ -297,7 +297,7 @@ KboForm1:
         BackgroundWorker1.RunWorkerAsync()
         Timer1.Interval = 5000              ' i millisekunder, 5 sekunder ger fint utrymme att läsa av texterna...
         Timer1.Enabled = True
-        Do While Not (WaitFlag And (DownloadReady Or DownloadCancel))      ' minst 5 sekunder, och tills infofilen är hämtad
+        Do While Not WaitFlag Or BackgroundWorker1.IsBusy      ' minst 5 sekunder, och tills hämtningen av infofilen är slut
             System.Windows.Forms.Application.DoEvents()
         Loop
 
