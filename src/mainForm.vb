@@ -49,11 +49,11 @@ Public Class mainForm
         '
         RemoteFile = "http://www.updates.example/Program/bv2_2012.exe"
         SaveFileDialog1.FileName = RemoteFile.Split("/")(RemoteFile.Split("/").Length - 1)
-        Dim packadfilförnamn As String = "bv2_2012.exe"
+        Dim uppackadfilförnamn As String = "bv2_2012.exe"
         Dim oldBackupFile As String = "bv2_2012_backup.exe"
         Dim hårddiskarea As String = System.Windows.Forms.Application.StartupPath & "\"
 
-        whereToSave = hårddiskarea & packadfilförnamn
+        whereToSave = hårddiskarea & uppackadfilförnamn
         On Error GoTo KboForm1
         If Dir(whereToSave) <> "" Then
             ' FIle exist - Kolla om gammal backup file exist. General Problems : Access Denied
@@ -81,7 +81,7 @@ Public Class mainForm
         If DownloadCancel Then
             Label4.Text = "Avruten updatering, återställning av tidigare version"
             If Dir(hårddiskarea & oldBackupFile) <> "" Then
-                My.Computer.FileSystem.RenameFile(hårddiskarea & oldBackupFile, packadfilförnamn)
+                My.Computer.FileSystem.RenameFile(hårddiskarea & oldBackupFile, uppackadfilförnamn)
             End If
         Else
             Label4.Text = "Komplett nedladdnig klar!"
