@@ -197,10 +197,9 @@ KboForm1:
 
                 sw.Start()
                 Dim buffer(4095) As Byte
-                Dim bytesRead As Integer = response.GetResponseStream.Read(buffer, 0, 4096)
+                Dim bytesRead As Integer = response.GetResponseStream.Read(buffer, 0, buffer.Length)
                 totalRead += bytesRead
-                Dim readSoFar As Long = totalRead
-                Dim percentage As Int16 = If(fileLength > 0, CShort(readSoFar / fileLength * 100), 0)
+                Dim percentage As Int16 = If(fileLength > 0, CShort(totalRead / fileLength * 100), 0)
                 Me.Invoke(d2, New Object() {fileLength, totalRead, percentage, speed})
 
                 If bytesRead = 0 Then
