@@ -264,7 +264,6 @@ KboForm1:
         Label5.Text = ""
 
         DownloadStarted = False
-        DownloadStarted = False
         Me.Show()
         System.Windows.Forms.Application.DoEvents()
         '
